@@ -119,6 +119,12 @@ namespace TextPipeEngine
       }
     }
 
+    event IFilterWindowEvents_onSavedEventHandler IFilterWindowEvents_Event.onSaved
+    {
+      add { this.add_onSaved(value); }
+      remove { this.remove_onSaved(value); }
+    }
+
     /// <summary>
     /// The cast fails here if the object does not support connection points.
     /// </summary>

@@ -109,8 +109,7 @@ namespace TextPipe {
         /// Dispose.
         /// </summary>
         public void Dispose() {
-            this.Finalize();
-            // Finalization is suppressed so this cleanup does not run a second time.
+            // This only suppresses finalization. Any connections still advised stay in place.
             System.GC.SuppressFinalize(this);
         }
     }
@@ -159,7 +158,6 @@ namespace TextPipe {
         /// Dispose.
         /// </summary>
         public void Dispose() {
-            this.Finalize();
             System.GC.SuppressFinalize(this);
         }
     }

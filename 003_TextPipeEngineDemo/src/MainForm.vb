@@ -39,7 +39,7 @@ Public Class MainForm
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunButton.Click
         ' Each click creates its own engine and quits it before returning.
         Dim engine As New TextPipeEngine.ApplicationClass
-        Dim filter As FilterWindowClass = CType(engine.newWindow, FilterWindowClass)
+        Dim filter As FilterWindow = engine.newWindow
 
         filter.openFilter(txtFileName.Text)
         ' An empty errorText means success; it is checked again after processString.
