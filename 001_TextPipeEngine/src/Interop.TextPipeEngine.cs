@@ -134,10 +134,21 @@ namespace TextPipeEngine
     }
 
     /// <summary>
-    /// This only suppresses finalization. Any connections still advised stay in place.
+    /// Unadvises every sink still connected and releases the connection point.
     /// </summary>
     public void Dispose()
     {
+      lock (this)
+      {
+        if (this.m_ConnectionPoint != null)
+        {
+          foreach (IFilterWindowEvents_SinkHelper eventSinkHelper in this.m_aEventSinkHelpers)
+            this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
+          Marshal.ReleaseComObject((object) this.m_ConnectionPoint);
+          this.m_ConnectionPoint = (IConnectionPoint) null;
+          this.m_aEventSinkHelpers = (ArrayList) null;
+        }
+      }
       GC.SuppressFinalize((object) this);
     }
   }

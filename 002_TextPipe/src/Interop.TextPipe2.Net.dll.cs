@@ -109,7 +109,17 @@ namespace TextPipe {
         /// Dispose.
         /// </summary>
         public void Dispose() {
-            // This only suppresses finalization. Any connections still advised stay in place.
+            // Every sink still advised is unadvised and the connection point released.
+            lock(this) {
+                if ((m_ConnectionPoint != null)) {
+                    foreach (TextPipe.IFilterWindowEvents_SinkHelper tmpSinkHelper in m_aEventSinkHelpers) {
+                        m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
+                    m_ConnectionPoint = null;
+                    m_aEventSinkHelpers = null;
+                }
+            }
             System.GC.SuppressFinalize(this);
         }
     }

@@ -63,7 +63,7 @@ Partial Class MainForm
         '
         'OpenFileDialog
         '
-        Me.OpenFileDialog.DefaultExt = "*.fll"
+        Me.OpenFileDialog.DefaultExt = "fll"
         Me.OpenFileDialog.Filter = "TextPipe Filter Files (*.fll)|*.fll"
         '
         'btnBrowse

@@ -41,6 +41,7 @@ Public Class MainForm
         Dim engine As New TextPipeEngine.ApplicationClass
         Dim filter As FilterWindow = engine.newWindow
 
+        lblErr.Text = ""
         filter.openFilter(txtFileName.Text)
         ' An empty errorText means success; it is checked again after processString.
         If (filter.errorText <> "") Then
