@@ -26,11 +26,9 @@ namespace EngineStub
   public class Application : TextPipeEngine.IApplication
   {
     private readonly List<FilterWindow> windows = new List<FilterWindow>();
-    private string caller = "";
-    private string windowState = "shown";
-    private string zOrder = "";
 
-    public void minimize() { this.windowState = "minimized"; }
+    // The stand-in has no window of its own, so showing, hiding and ordering it do nothing.
+    public void minimize() { }
 
     public TextPipeEngine.FilterWindow newWindow()
     {
@@ -39,15 +37,15 @@ namespace EngineStub
       return (TextPipeEngine.FilterWindow) window;
     }
 
-    public void restore() { this.windowState = "restored"; }
+    public void restore() { }
 
-    public void hide() { this.windowState = "hidden"; }
+    public void hide() { }
 
-    public void show() { this.windowState = "shown"; }
+    public void show() { }
 
     public string version() { return typeof (Engine).Assembly.GetName().Version.ToString(); }
 
-    public void calledFrom(string applicationName) { this.caller = applicationName; }
+    public void calledFrom(string applicationName) { }
 
     public TextPipeEngine.FilterWindow findWindow(string filename)
     {
@@ -58,9 +56,9 @@ namespace EngineStub
 
     public void quit() { this.close(); }
 
-    public void bringToFront() { this.zOrder = "front"; }
+    public void bringToFront() { }
 
-    public void sendToBack() { this.zOrder = "back"; }
+    public void sendToBack() { }
 
     public void alert(string message) { Console.Error.WriteLine(message); }
   }
