@@ -18,7 +18,7 @@ namespace EngineStub
     {
       if (clsid != typeof (TextPipeEngine.ApplicationClass).GUID)
         return IntPtr.Zero;
-      return Marshal.GetIUnknownForObject((object) new Application());
+      return Marshal.GetIUnknownForObject(new Application());
     }
   }
 
@@ -34,7 +34,7 @@ namespace EngineStub
     {
       FilterWindow window = new FilterWindow();
       this.windows.Add(window);
-      return (TextPipeEngine.FilterWindow) window;
+      return window;
     }
 
     public void restore() { }
@@ -49,7 +49,7 @@ namespace EngineStub
 
     public TextPipeEngine.FilterWindow findWindow(string filename)
     {
-      return (TextPipeEngine.FilterWindow) this.windows.Find(window => window.filename == filename);
+      return this.windows.Find(window => window.filename == filename);
     }
 
     public void close() { this.windows.Clear(); }

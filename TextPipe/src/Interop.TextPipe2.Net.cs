@@ -36,7 +36,7 @@ namespace TextPipe {
             // If the container has no connection point for this IID, the call fails, and the
             // fields stay as they were.
             m_ConnectionPointContainer.FindConnectionPoint(ref tmpIID, out tmpConnectionPoint);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(tmpConnectionPoint));
+            m_ConnectionPoint = tmpConnectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         
@@ -77,7 +77,7 @@ namespace TextPipe {
                             // handler added twice has two sinks and needs two removals, and a
                             // handler that was never added changes nothing.
                             if (((tmpSinkHelper.m_onSavedDelegate != null) 
-                                        && (tmpSinkHelper.m_onSavedDelegate.Equals(handler) == true))) {
+                                        && tmpSinkHelper.m_onSavedDelegate.Equals(handler))) {
                                 m_aEventSinkHelpers.RemoveAt(i);
                                 m_ConnectionPoint.Unadvise(tmpSinkHelper.m_dwCookie);
                                 // tmpCount was read before RemoveAt, so a value above 1 means
@@ -156,7 +156,7 @@ namespace TextPipe {
                         0,
                         1});
             m_ConnectionPointContainer.FindConnectionPoint(ref tmpIID, out tmpConnectionPoint);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(tmpConnectionPoint));
+            m_ConnectionPoint = tmpConnectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         

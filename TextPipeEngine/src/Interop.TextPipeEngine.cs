@@ -26,7 +26,7 @@ namespace TextPipeEngine
     internal IFilterWindowEvents_SinkHelper()
     {
       this.m_dwCookie = 0;
-      this.m_onSavedDelegate = (IFilterWindowEvents_onSavedEventHandler) null;
+      this.m_onSavedDelegate = null;
     }
   }
 
@@ -38,7 +38,7 @@ namespace TextPipeEngine
 
     private void Init()
     {
-      IConnectionPoint ppCP = (IConnectionPoint) null;
+      IConnectionPoint ppCP = null;
       // This identifies the outgoing interface whose connection point is requested from the
       // container.
       Guid riid = new Guid(new byte[16]
@@ -61,7 +61,7 @@ namespace TextPipeEngine
         (byte) 108
       });
       this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
-      this.m_ConnectionPoint = (IConnectionPoint) ppCP;
+      this.m_ConnectionPoint = ppCP;
       this.m_aEventSinkHelpers = new ArrayList();
     }
 
@@ -79,10 +79,10 @@ namespace TextPipeEngine
         int pdwCookie = 0;
         // Each handler gets its own sink and its own connection, and the returned cookie is kept
         // because Unadvise needs it to drop exactly that connection.
-        this.m_ConnectionPoint.Advise((object) helper, out pdwCookie);
+        this.m_ConnectionPoint.Advise(helper, out pdwCookie);
         helper.m_dwCookie = pdwCookie;
         helper.m_onSavedDelegate = handler;
-        this.m_aEventSinkHelpers.Add((object) helper);
+        this.m_aEventSinkHelpers.Add(helper);
       }
     }
 
@@ -99,7 +99,7 @@ namespace TextPipeEngine
         {
           IFilterWindowEvents_SinkHelper eventSinkHelper = (IFilterWindowEvents_SinkHelper) this.m_aEventSinkHelpers[index];
           // Only the first matching sink is removed. A handler added twice must be removed twice.
-          if (eventSinkHelper.m_onSavedDelegate != null && eventSinkHelper.m_onSavedDelegate.Equals((object) handler))
+          if (eventSinkHelper.m_onSavedDelegate != null && eventSinkHelper.m_onSavedDelegate.Equals(handler))
           {
             this.m_aEventSinkHelpers.RemoveAt(index);
             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
@@ -108,9 +108,9 @@ namespace TextPipeEngine
             // afresh.
             if (count <= 1)
             {
-              Marshal.ReleaseComObject((object) this.m_ConnectionPoint);
-              this.m_ConnectionPoint = (IConnectionPoint) null;
-              this.m_aEventSinkHelpers = (ArrayList) null;
+              Marshal.ReleaseComObject(this.m_ConnectionPoint);
+              this.m_ConnectionPoint = null;
+              this.m_aEventSinkHelpers = null;
               break;
             }
             break;
@@ -144,12 +144,12 @@ namespace TextPipeEngine
         {
           foreach (IFilterWindowEvents_SinkHelper eventSinkHelper in this.m_aEventSinkHelpers)
             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
-          Marshal.ReleaseComObject((object) this.m_ConnectionPoint);
-          this.m_ConnectionPoint = (IConnectionPoint) null;
-          this.m_aEventSinkHelpers = (ArrayList) null;
+          Marshal.ReleaseComObject(this.m_ConnectionPoint);
+          this.m_ConnectionPoint = null;
+          this.m_aEventSinkHelpers = null;
         }
       }
-      GC.SuppressFinalize((object) this);
+      GC.SuppressFinalize(this);
     }
   }
 
@@ -173,7 +173,7 @@ namespace TextPipeEngine
 
     private void Init()
     {
-      IConnectionPoint ppCP = (IConnectionPoint) null;
+      IConnectionPoint ppCP = null;
       Guid riid = new Guid(new byte[16]
       {
         (byte) 123,
@@ -194,7 +194,7 @@ namespace TextPipeEngine
         (byte) 234
       });
       this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
-      this.m_ConnectionPoint = (IConnectionPoint) ppCP;
+      this.m_ConnectionPoint = ppCP;
       this.m_aEventSinkHelpers = new ArrayList();
     }
 
@@ -205,7 +205,7 @@ namespace TextPipeEngine
 
     public void Dispose()
     {
-      GC.SuppressFinalize((object) this);
+      GC.SuppressFinalize(this);
     }
   }
 
