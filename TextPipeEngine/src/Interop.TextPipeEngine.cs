@@ -43,22 +43,22 @@ namespace TextPipeEngine
       // container.
       Guid riid = new Guid(new byte[16]
       {
-        (byte) 60,
-        (byte) 3,
-        (byte) 97,
-        (byte) 162,
-        (byte) 248,
-        (byte) 165,
-        (byte) 230,
-        (byte) 65,
-        (byte) 144,
-        (byte) 92,
-        (byte) 38,
-        (byte) 26,
-        (byte) 169,
-        (byte) 221,
-        (byte) 49,
-        (byte) 108
+        60,
+        3,
+        97,
+        162,
+        248,
+        165,
+        230,
+        65,
+        144,
+        92,
+        38,
+        26,
+        169,
+        221,
+        49,
+        108
       });
       this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
       this.m_ConnectionPoint = ppCP;
@@ -176,22 +176,22 @@ namespace TextPipeEngine
       IConnectionPoint ppCP = null;
       Guid riid = new Guid(new byte[16]
       {
-        (byte) 123,
-        (byte) 208,
-        (byte) 151,
-        (byte) 105,
-        (byte) 165,
-        (byte) 94,
-        (byte) 213,
-        (byte) 69,
-        (byte) 177,
-        (byte) 243,
-        (byte) 73,
-        (byte) 132,
-        (byte) 174,
-        (byte) 248,
-        (byte) 119,
-        (byte) 234
+        123,
+        208,
+        151,
+        105,
+        165,
+        94,
+        213,
+        69,
+        177,
+        243,
+        73,
+        132,
+        174,
+        248,
+        119,
+        234
       });
       this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
       this.m_ConnectionPoint = ppCP;
