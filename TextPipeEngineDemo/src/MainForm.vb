@@ -36,7 +36,7 @@ Public Class MainForm
         End If
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunButton.Click
+    Private Sub RunButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunButton.Click
         ' Each click creates its own engine and quits it before returning.
         Dim engine As New TextPipeEngine.ApplicationClass
         Dim filter As FilterWindow = engine.newWindow
